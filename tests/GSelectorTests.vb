@@ -14,13 +14,19 @@ Public Class GSelectorTests
         global_.GB._Password = password
     End Sub
 
-    Private Shared Function NewSelector(Optional ByVal sql As String = SampleSql) As GSelector
+    ' A GSelector with its properties set as a designer sets them, before EndInit.
+    Private Shared Function Unfinished(Optional ByVal sql As String = SampleSql) As GSelector
         Dim selector As New GSelector
         selector.BeginInit()
         selector.DSN = "gxselector"
         selector.SQL = sql
         selector.CodeField = "code"
         selector.LabelField = "descr"
+        Return selector
+    End Function
+
+    Private Shared Function NewSelector(Optional ByVal sql As String = SampleSql) As GSelector
+        Dim selector = Unfinished(sql)
         selector.EndInit()
         Return selector
     End Function
@@ -72,14 +78,9 @@ Public Class GSelectorTests
 
     <Fact>
     Public Sub Job2_TypingShowsDescriptionAndRaisesChange()
-        Dim selector As New GSelector
+        Dim selector = Unfinished()
         Dim changes = 0
         AddHandler selector.Change, Sub(sender, e) changes += 1
-        selector.BeginInit()
-        selector.DSN = "gxselector"
-        selector.SQL = SampleSql
-        selector.CodeField = "code"
-        selector.LabelField = "descr"
         Type(selector, "A01")
         Assert.Equal(0, changes)
         Assert.Equal("", selector.Label)
@@ -96,14 +97,9 @@ Public Class GSelectorTests
 
     <Fact>
     Public Sub Job3_SettingCodeRaisesOneChangeAfterEndInit()
-        Dim selector As New GSelector
+        Dim selector = Unfinished()
         Dim changes = 0
         AddHandler selector.Change, Sub(sender, e) changes += 1
-        selector.BeginInit()
-        selector.DSN = "gxselector"
-        selector.SQL = SampleSql
-        selector.CodeField = "code"
-        selector.LabelField = "descr"
         selector.Code = "A01"
         Assert.Equal(0, changes)
         selector.EndInit()
