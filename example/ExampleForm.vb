@@ -3,7 +3,7 @@
 ' name and password, as a host's login would. Each event of the control prints one line.
 Public Class ExampleForm
     Inherits Form
-    Friend WithEvents Selector As GSelector
+    Friend Selector As GSelector
 
     Public Sub New()
         Selector = New GSelector
@@ -20,26 +20,14 @@ Public Class ExampleForm
         Text = "GXSelector example"
         Selector.EndInit()
         ResumeLayout(False)
+        AddHandler Selector.Change, Sub(sender, e) Report("Change")
+        AddHandler Selector.ButtonClick, Sub(sender, e) Report("ButtonClick")
+        AddHandler Selector.Click, Sub(sender, e) Report("Click")
+        AddHandler Selector.DblClick, Sub(sender, e) Report("DblClick")
     End Sub
 
     Private Sub Report(ByVal eventName As String)
         Console.WriteLine(eventName & ": Code=" & Selector.Code & " Label=" & Selector.Label)
-    End Sub
-
-    Private Sub Selector_Change(ByVal sender As Object, ByVal e As EventArgs) Handles Selector.Change
-        Report("Change")
-    End Sub
-
-    Private Sub Selector_ButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles Selector.ButtonClick
-        Report("ButtonClick")
-    End Sub
-
-    Private Sub Selector_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Selector.Click
-        Report("Click")
-    End Sub
-
-    Private Sub Selector_DblClick(ByVal sender As Object, ByVal e As EventArgs) Handles Selector.DblClick
-        Report("DblClick")
     End Sub
 
     Public Shared Sub Main(ByVal args() As String)
