@@ -382,26 +382,30 @@ Public Class GSelector
             dataBase.Open()
             simpleDataReader = dataBaseCommand.ExecuteReader()
         Catch
+            If Not dataBase Is Nothing Then dataBase.Close()
             Exit Sub
         End Try
-        If simpleDataReader.HasRows Then
-            While simpleDataReader.Read
-                ' A NULL becomes "" rather than being skipped, so both lists keep the same length
-                ' and order.
-                If IsDBNull(simpleDataReader.Item(mvarLabelField)) Then
-                    collLabel.Add("")
-                Else
-                    collLabel.Add(CStr(simpleDataReader.Item(mvarLabelField)))
-                End If
-                If IsDBNull(simpleDataReader.Item(mvarCodeField)) Then
-                    collCode.Add("")
-                Else
-                    collCode.Add(CStr(simpleDataReader.Item(mvarCodeField)))
-                End If
-            End While
-        End If
-        simpleDataReader.Close()
-        dataBase.Close()
+        Try
+            If simpleDataReader.HasRows Then
+                While simpleDataReader.Read
+                    ' A NULL becomes "" rather than being skipped, so both lists keep the same length
+                    ' and order.
+                    If IsDBNull(simpleDataReader.Item(mvarLabelField)) Then
+                        collLabel.Add("")
+                    Else
+                        collLabel.Add(CStr(simpleDataReader.Item(mvarLabelField)))
+                    End If
+                    If IsDBNull(simpleDataReader.Item(mvarCodeField)) Then
+                        collCode.Add("")
+                    Else
+                        collCode.Add(CStr(simpleDataReader.Item(mvarCodeField)))
+                    End If
+                End While
+            End If
+        Finally
+            simpleDataReader.Close()
+            dataBase.Close()
+        End Try
     End Sub
 
     ''' <summary>
