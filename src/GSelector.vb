@@ -145,9 +145,7 @@ Public Class GSelector
 
     Public ReadOnly Property Label() As String
         Get
-            Dim Str As String
-            Str = txtLabel.Text
-            Return Str
+            Return txtLabel.Text
         End Get
     End Property
     Property ButtonCaption() As String
@@ -367,9 +365,7 @@ Public Class GSelector
         Dim simpleDataReader As Odbc.OdbcDataReader
         Dim dbSource As String
         Dim dataBaseCommand As Odbc.OdbcCommand
-        Dim Global_ As New GBGlobal
-        Dim G As GGBasic
-        G = Global_.GB
+        Dim G As GGBasic = New GBGlobal().GB
         ' The user name and password come from the shared GBGlobal settings, not from this
         ' control.
         dbSource = "DSN=" & mvarDSN & ";UID=" & G._UserName & ";PWD=" & G._Password
@@ -464,10 +460,10 @@ Public Class GSelector
     ''' other parts match it.
     ''' </summary>
     Private Sub mskCode_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles mskCode.Resize
-        Dim sa As Integer = mskCode.Height
-        Me.Height = sa
-        txtLabel.Height = sa
-        Button.Height = sa
+        Dim codeHeight As Integer = mskCode.Height
+        Me.Height = codeHeight
+        txtLabel.Height = codeHeight
+        Button.Height = codeHeight
 
     End Sub
     ''' <summary>
