@@ -46,7 +46,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job1_ReadsCodesAndDescriptionsOverOdbc()
+    Public Sub ReadsCodesAndDescriptionsOverOdbc()
         Dim selector = NewSelector()
         Type(selector, "B02")
         Assert.Equal("Bananas", selector.Label)
@@ -62,7 +62,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job1_FailedConnectionOrQueryKnowsNoCode()
+    Public Sub FailedConnectionOrQueryKnowsNoCode()
         Try
             Login("wrong")
             Dim wrongPassword = NewSelector()
@@ -77,7 +77,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job2_TypingShowsDescriptionAndRaisesChange()
+    Public Sub TypingShowsDescriptionAndRaisesChange()
         Dim selector = Unfinished()
         Dim changes = 0
         AddHandler selector.Change, Sub(sender, e) changes += 1
@@ -96,7 +96,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job3_SettingCodeRaisesOneChangeAfterEndInit()
+    Public Sub SettingCodeRaisesOneChangeAfterEndInit()
         Dim selector = Unfinished()
         Dim changes = 0
         AddHandler selector.Change, Sub(sender, e) changes += 1
@@ -120,7 +120,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job4_ClosedOrIncompleteSourceLeavesDescription()
+    Public Sub ClosedOrIncompleteSourceLeavesDescription()
         Dim closers As New List(Of Action(Of GSelector)) From {
             Sub(s) s.GConnectClose(), Sub(s) s.DSN = "", Sub(s) s.SQL = "",
             Sub(s) s.CodeField = "", Sub(s) s.LabelField = ""}
@@ -135,7 +135,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job5_LaysOutPartsLeftToRight()
+    Public Sub LaysOutPartsLeftToRight()
         Dim selector = NewSelector()
         Dim label = Part(selector, "txtLabel")
         Dim button = Part(selector, "Button")
@@ -153,7 +153,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job6_EnabledTakesButtonEnabledWithIt()
+    Public Sub EnabledTakesButtonEnabledWithIt()
         Dim selector = NewSelector()
         Dim code = Part(selector, "mskCode")
         Dim label = Part(selector, "txtLabel")
@@ -173,7 +173,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job7_PartsRaiseTheControlsEvents()
+    Public Sub PartsRaiseTheControlsEvents()
         Dim selector = NewSelector()
         Dim raised As New List(Of String)
         AddHandler selector.ButtonClick, Sub(sender, e) raised.Add("ButtonClick")
@@ -188,7 +188,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job8_LooksReachTheParts()
+    Public Sub LooksReachTheParts()
         Dim selector = NewSelector()
         Dim code = Part(selector, "mskCode")
         Dim label = Part(selector, "txtLabel")
@@ -213,7 +213,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job9_EntryRules()
+    Public Sub EntryRules()
         Dim selector = NewSelector()
         Dim code = CType(Part(selector, "mskCode"), TextBox)
         selector.Mask = "000"
@@ -231,7 +231,7 @@ Public Class GSelectorTests
     End Sub
 
     <Fact>
-    Public Sub Job10_ProportionsKeepOnlyValuesInside0To100()
+    Public Sub ProportionsKeepOnlyValuesInside0To100()
         Dim selector = NewSelector()
         selector.CodeProportion = 40
         selector.ButtonProportion = 20
